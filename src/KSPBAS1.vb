@@ -23,7 +23,6 @@ Module KSPBAS1
         '   目的：iLevel が iLevelNow 以下のとき、時刻とメッセージをログファイルに追記する
         '************************************************************
         If iLevel > iLevelNow Then Exit Sub
-        If Loc_LogFile = "" Then Exit Sub
         IO.File.AppendAllText(Loc_LogFile, System.DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss") + " " + sMsg + vbCrLf)
     End Sub
 
