@@ -101,12 +101,15 @@ Public Class FrmSetLauncherJob
         Call DoGetScreen()
         If Loc_Memo.Length < 1 Then
             txtTitle.Focus()
+            ' A job needs a title; an empty job path empties the slot whatever the title.
+            If Loc_LauncherJob.Length > 0 Then Exit Sub
         End If
         If Loc_LauncherJob.Length < 1 Then
             txtJob.Focus()
         End If
         If Loc_No < 1 Or Loc_No > 10 Then
             cmbNo.Focus()
+            Exit Sub
         End If
         btnSET.Enabled = False
         G_LaunchJobMemo(Loc_No) = Loc_Memo

@@ -433,6 +433,7 @@ Public Class frmMain
             ' A process that has exited is dropped, so its slot is launched again below.
             If G_pROC(iCnt) IsNot Nothing Then
                 If G_pROC(iCnt).HasExited = True Then
+                    G_pROC(iCnt).Dispose()
                     G_pROC(iCnt) = Nothing
                 End If
             End If

@@ -98,7 +98,7 @@ Public Class JobTests
                 Dim dlg As FrmSetLauncherJob = Application.OpenForms.OfType(Of FrmSetLauncherJob).First()
                 Try
                     iSettingOpen = G_Setting
-                    For Each slot As String() In {New String() {"02", "two", "/bin/true"}, New String() {"04", "four", "/bin/false"}, New String() {"04", "four", ""}}
+                    For Each slot As String() In {New String() {"02", "two", "/bin/true"}, New String() {"04", "four", "/bin/false"}, New String() {"04", "", ""}, New String() {"05", "", "/bin/true"}}
                         dlg.cmbNo.SelectedItem = slot(0)
                         dlg.txtTitle.Text = slot(1)
                         dlg.txtJob.Text = slot(2)
@@ -116,7 +116,7 @@ Public Class JobTests
 
         Assert.Equal(1, iSettingOpen)
         Assert.Equal(0, G_Setting)
-        Assert.Equal({"01||", "02|two|/bin/true", "03||", "04|four|", "05||"}, sGrid)
+        Assert.Equal({"01||", "02|two|/bin/true", "03||", "04||", "05||"}, sGrid)
         Assert.EndsWith("Job Count:2", f.ListBox1.Items(f.ListBox1.Items.Count - 1).ToString)
         Dim sLines As String() = File.ReadAllLines(sIni)
         Assert.Contains("JOB2=/bin/true", sLines)
