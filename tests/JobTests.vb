@@ -1,7 +1,7 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' One test a job of JOBS.md, through frmMain and FrmSetLauncherJob as the program joins them.
+''' Tests of the program's work, through frmMain and FrmSetLauncherJob as the program joins them.
 ''' Forms need an X display with a window manager (openbox), so that frmMain is activated.
 ''' </summary>
 Public Class JobTests
@@ -55,7 +55,7 @@ Public Class JobTests
     End Function
 
     <Fact>
-    Public Sub Job01_StartReadsSettingsLocksMinimizesAndRefusesASecondCopy()
+    Public Sub StartReadsSettingsLocksMinimizesAndRefusesASecondCopy()
         Dim f As frmMain = OpenMain("JOB2=/bin/true")
         Assert.EndsWith("Job Count:2", f.ListBox1.Items(0).ToString)
         Assert.Equal(1, LogCount("LAUNCHER Start."))
@@ -72,7 +72,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job02_RoundsRestartExitedJobsAndRetryFailedOnesUnlessSetting()
+    Public Sub RoundsRestartExitedJobsAndRetryFailedOnesUnlessSetting()
         Dim f As frmMain = OpenMain("INTERVAL=2", "JOB1=/bin/true", "JOB3=/no/such/job")
         Assert.True(PumpUntil(Function() LogCount("LAUNCH[/bin/true]") >= 2 AndAlso LogCount("ERR:LAUNCH[/no/such/job]") >= 4, 15000))
         Assert.Contains(f.ListBox1.Items.Cast(Of String), Function(s) s.EndsWith("Do Launcher"))
@@ -86,7 +86,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job03_SettingDialogStoresSlotsAndEmptiesOne()
+    Public Sub SettingDialogStoresSlotsAndEmptiesOne()
         Dim f As frmMain = OpenMain("INTERVAL=9")
         f.chkPermitOpe.Checked = True
         Dim iSettingOpen As Integer = -1
@@ -125,7 +125,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job04_DisplayOptionSwitchesWindowAndIsKept()
+    Public Sub DisplayOptionSwitchesWindowAndIsKept()
         Dim f As frmMain = OpenMain()
         Assert.True(f.chkDispOption.Checked)
         Dim iFull As Integer = f.Height
@@ -139,7 +139,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job05_IntervalIsSavedOnExitAndBadValuesBecome30()
+    Public Sub IntervalIsSavedOnExitAndBadValuesBecome30()
         For Each pair As Object() In {New Object() {"7", 7}, New Object() {"abc", 30}, New Object() {"0", 30}}
             Dim f As frmMain = OpenMain()
             f.txtCheckJobInterval.Text = CStr(pair(0))
@@ -152,7 +152,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job06_OperationCheckLocksPanelAndSetting()
+    Public Sub OperationCheckLocksPanelAndSetting()
         Dim f As frmMain = OpenMain()
         f.chkPermitOpe.Checked = True
         Assert.True(f.pnlOPE.Enabled AndAlso f.btnSetting.Enabled)
@@ -166,7 +166,7 @@ Public Class JobTests
     <InlineData("btnTaskSched", "taskschd.msc ", True)>
     <InlineData("btnReboot", "shutdown.exe /r /f /t 0", False)>
     <InlineData("btnShutdown", "shutdown.exe /s /f /t 0", False)>
-    Public Sub Job08to12_PanelButtonsReachTheirProgram(ByVal sButton As String, ByVal sExpected As String, ByVal bComesBack As Boolean)
+    Public Sub PanelButtonsReachTheirProgram(ByVal sButton As String, ByVal sExpected As String, ByVal bComesBack As Boolean)
         Dim sRecord As String = Path.Combine(sTmp, "record")
         For Each sName As String In {"cmd", "shell:startup", "taskschd.msc", "shutdown.exe"}
             WriteScript(sName, "echo ""$(basename ""$0"") $*"" >> """ + sRecord + """")
@@ -190,7 +190,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job13_ExitClosesWaitsKillsAndLogsEnd()
+    Public Sub ExitClosesWaitsKillsAndLogsEnd()
         Dim sJob As String = WriteScript("stubborn", "trap '' TERM" + vbLf + "while :; do sleep 1; done")
         Dim f As frmMain = OpenMain("INTERVAL=2", "JOB1=" + sJob)
         Assert.True(PumpUntil(Function() G_pROC(1) IsNot Nothing, 5000))
@@ -203,7 +203,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job14_ListMessagesAndErrorsAreLoggedWithTimeAndTheListEmpties()
+    Public Sub ListMessagesAndErrorsAreLoggedWithTimeAndTheListEmpties()
         G_MaxLine_Listbox = 3
         Try
             Dim f As frmMain = OpenMain("INTERVAL=2", "JOB1=/no/such/job")
