@@ -135,7 +135,7 @@ Public Class FrmSetLauncherJob
         End If
     End Sub
 
-    Private Sub FrmSetMenuJob_CausesValidationChanged(sender As System.Object, e As System.EventArgs) Handles Me.CausesValidationChanged
+    Private Sub FrmSetLauncherJob_CausesValidationChanged(sender As System.Object, e As System.EventArgs) Handles Me.CausesValidationChanged
         ' Loc_FirstTime is set only in Load, so this centering runs at most once after it.
         If Loc_FirstTime = 0 Then
             Exit Sub
@@ -149,7 +149,7 @@ Public Class FrmSetLauncherJob
         ModLaunch.G_Setting = 0
     End Sub
 
-    Private Sub FrmSetMenuJob_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmSetLauncherJob_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         Loc_FirstTime = 1
         Call KSPBAS1.KSPCenterForm(Me)
         Loc_No = 1

@@ -27,7 +27,7 @@ Module ModLaunch
         G_SystemIntervalSec = DoNormalizeJobHealthCheckInterval(CInt(Val(DoGetSetting(dic, "INTERVAL", C_INTERVAL_DEFAULT.ToString))))
     End Sub
 
-    Public Sub InitMenuJob()
+    Public Sub InitLaunchJob()
         DoReadLaunchJobInf()
     End Sub
 

@@ -154,7 +154,7 @@ Public Class frmMain
         Init(C_Me)
 
         InitLaunch()
-        InitMenuJob()
+        InitLaunchJob()
 
         DoInitScreen()
 
@@ -293,15 +293,15 @@ Public Class frmMain
         End If
 
         If G_LaunchJobCnt > 0 Then
-            Dim sT1 As String
-            Dim sDir As System.DateTime
-            sDir = System.DateTime.Now
-            sT1 = sDir.ToString("yyyy/MM/dd HH:mm:ss") + " " + "Do Launcher"
+            Dim sMsg As String
+            Dim dtNow As System.DateTime
+            dtNow = System.DateTime.Now
+            sMsg = dtNow.ToString("yyyy/MM/dd HH:mm:ss") + " " + "Do Launcher"
 
-            txtDISP.Text = sT1
+            txtDISP.Text = sMsg
 
             If G_LaunchDisp <> 0 Then
-                DoDisp1(sT1)
+                DoDisp1(sMsg)
             End If
 
 
@@ -331,9 +331,9 @@ Public Class frmMain
 
 
     Private Sub subLauncherJobSet()
-        Dim CHK As New FrmSetLauncherJob()
-        CHK.ShowDialog()
-        CHK.Dispose()
+        Dim frm As New FrmSetLauncherJob()
+        frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     '//////////////////////////////////////////////////////////////////////////////////////////////////////////////////
@@ -476,14 +476,14 @@ Public Class frmMain
             ListBox1.Items.Clear()
         End If
 
-        Dim sT1 As String
-        Dim sDir As System.DateTime
-        sDir = System.DateTime.Now
-        sT1 = sDir.ToString("yyyy/MM/dd HH:mm:ss")
+        Dim sTime As String
+        Dim dtNow As System.DateTime
+        dtNow = System.DateTime.Now
+        sTime = dtNow.ToString("yyyy/MM/dd HH:mm:ss")
 
         KSPWrite_Logging(G_MyLOGLevelNow, 1, sMsg)
 
-        ListBox1.Items.Add(sT1 + " " + sMsg)
+        ListBox1.Items.Add(sTime + " " + sMsg)
         ' Selecting the newest item scrolls it into view.
         ListBox1.SetSelected(ListBox1.Items.Count - 1, True) 'Item Select
     End Sub
