@@ -73,8 +73,8 @@ Public Class FrmSetLauncherJob
         fullName = CType(e.Data.GetData(DataFormats.FileDrop, False), String())
         ' Only the first dropped item is taken; a folder fails File.Exists and leaves the box
         ' unchanged.
-        If IO.File.Exists(fullName(0).ToString) Then
-            txtJob.Text = KSPBAS1.KSPMakeFullpath_ForCheckInput(fullName(0).ToString)
+        If IO.File.Exists(fullName(0)) Then
+            txtJob.Text = KSPBAS1.KSPMakeFullpath_ForCheckInput(fullName(0))
         End If
 
     End Sub

@@ -5,10 +5,8 @@ Module ModPROC
         '   目的：指定されたフォルダをエクスプローラで開く
         '   IN:sFolder   フルパスでフォルダを指定する ex. C:\XXXX\
         '************************************************************
-        Dim p As System.Diagnostics.Process
         ' Process.Start with a bare string goes through the shell, so a folder opens in Explorer.
-        ' The returned process may be Nothing.
-        p = System.Diagnostics.Process.Start(sFolder)
+        System.Diagnostics.Process.Start(sFolder)
     End Sub
 
     Public Sub DoExec(ByVal sName As String)
@@ -18,8 +16,7 @@ Module ModPROC
         '   IN:sName   コマンド デフォルト登録している場合とか
         '              フルパスでプログラムを指定する ex. C:\XXXX\TEST.BAT
         '************************************************************
-        Dim p As System.Diagnostics.Process
         ' A missing file raises Win32Exception here.
-        p = System.Diagnostics.Process.Start(sName)
+        System.Diagnostics.Process.Start(sName)
     End Sub
 End Module
