@@ -17,7 +17,7 @@ Public Class FrmSetLauncherJob
     Private Sub DoDispScreen()
         Dim intIdx As Integer
         cmbNo.Items.Clear()
-        For intIdx = 1 To 5
+        For intIdx = 1 To C_JOBMAX
             cmbNo.Items.Add(intIdx.ToString("00"))
         Next
         ' After Items.Clear the index is -1, so this assignment fires SelectedIndexChanged, which
@@ -47,7 +47,7 @@ Public Class FrmSetLauncherJob
         Dim intColIndex As Integer
         Dim intIndex As Integer
         DataGridView1.Rows.Clear()
-        For intIndex = 1 To 5
+        For intIndex = 1 To C_JOBMAX
             DataGridView1.Rows.Add()
             ' AllowUserToAddRows is False, so the row just added is the last one.
             intRowIndex = DataGridView1.Rows.Count - 1

@@ -7,7 +7,7 @@ Module ModLaunch
     ''' 1: the full window, 0: the compact top row.
     ''' </summary>
     Public G_LaunchDisp As Integer = 1
-    Public G_SystemIntervalSec As Integer = 30
+    Public G_SystemIntervalSec As Integer = C_INTERVAL_DEFAULT
     ''' <summary>
     ''' The highest slot that holds a job path, 0 when none.
     ''' </summary>
@@ -17,7 +17,7 @@ Module ModLaunch
     Public G_LaunchJobMemo(10) As String
     Public G_pROC(10) As System.Diagnostics.Process
 
-    Private Const C_JOBMAX As Integer = 5
+    Public Const C_JOBMAX As Integer = 5
     Private Const C_INTERVAL_DEFAULT As Integer = 30
     Private Const C_SETTINGFILE As String = "LAUNCHER.ini"
 

@@ -426,7 +426,7 @@ Public Class frmMain
         Dim iCnt As Integer
 
         ' Slots 1 through 5 are checked. Slots with an empty path are skipped.
-        For iCnt = 1 To 5
+        For iCnt = 1 To C_JOBMAX
             If G_LaunchJob(iCnt) = "" Then Continue For
 
 
